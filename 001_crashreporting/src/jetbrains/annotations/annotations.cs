@@ -26,4 +26,42 @@ namespace crashreporting.jetbrains.annotations
     /// </summary>
     WithMembers = Itself | Members
   }
+
+  /// <summary>
+  /// Marks a type or member as part of the public API, so it is not reported as unused.
+  /// </summary>
+  [AttributeUsage(AttributeTargets.All, Inherited = false)]
+  public sealed class PublicAPIAttribute : Attribute
+  {
+  }
+
+  /// <summary>
+  /// Marks a symbol that is used only implicitly, through reflection or interop.
+  /// </summary>
+  [AttributeUsage(AttributeTargets.All, Inherited = false)]
+  public sealed class UsedImplicitlyAttribute : Attribute
+  {
+    public UsedImplicitlyAttribute()
+      : this(ImplicitUseKindFlags.Default, ImplicitUseTargetFlags.Default)
+    {
+    }
+
+    public UsedImplicitlyAttribute(ImplicitUseKindFlags useKindFlags, ImplicitUseTargetFlags targetFlags)
+    {
+      UseKindFlags = useKindFlags;
+      TargetFlags = targetFlags;
+    }
+
+    public ImplicitUseKindFlags UseKindFlags { get; private set; }
+    public ImplicitUseTargetFlags TargetFlags { get; private set; }
+  }
+
+  /// <summary>
+  /// The marked value may be null, so callers must check it.
+  /// </summary>
+  [AttributeUsage(AttributeTargets.Method | AttributeTargets.Parameter | AttributeTargets.Property |
+                  AttributeTargets.Delegate | AttributeTargets.Field)]
+  public sealed class CanBeNullAttribute : Attribute
+  {
+  }
 }
