@@ -328,7 +328,7 @@ Module GlobalVars
             StartingDestName = loadSettingsFile.Root.Elements(el_StartDest).Value
             Dim DestCount = (From gr In Groups From di In gr.Dests Where di.name.ToLower = StartingDestName.ToLower).Count
             If DestCount > 0 Then
-                StartingDest = (From gr In Groups From di In gr.Dests Where di.name.ToLower = StartingDestName.ToLower).First
+                StartingDest = (From gr In Groups From di In gr.Dests Where di.name.ToLower = StartingDestName.ToLower Select di).First
                 StartingDestCoords = StartingDest.x & "," & StartingDest.y
                 Return True
             Else

@@ -60,10 +60,10 @@ Public Class ProcessingControl
 
     Public Property _BackGroundColor As Color
         Set(value As Color)
-            BackColor.Color = value
+            DirectCast(Resources("BackColor"), SolidColorBrush).Color = value
         End Set
         Get
-            Return BackColor.Color
+            Return DirectCast(Resources("BackColor"), SolidColorBrush).Color
         End Get
     End Property
 

@@ -275,6 +275,21 @@ Namespace WayfindingApi
     End Class
     
     ''' <summary>
+    ''' The kinds of way between floors. The names travel as text, so they must match the service's.
+    ''' </summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.0.30319.34234"),  _
+     System.SerializableAttribute(),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://api.routeguide.example")>  _
+    Public Enum VerticalLiftTypes
+        
+        Elevator
+        
+        Stairs
+        
+        Escalator
+    End Enum
+    
+    ''' <summary>
     ''' Holds the text of a direction and a flag named isSingleElevatorPathUsed, both read from the
     ''' reply in Order sequence.
     ''' </summary>
