@@ -120,7 +120,7 @@ Public Class ApiHelper
             ApiVars.Groups.Add(New DestinationGroup("All Destinations", tgList))
 
             Dim cad = (From dg In ApiVars.Groups
-                       Where dg.Name = "NoGroupOrDepartment").First
+                       Where dg.Name = "NoGroupOrDepartment").FirstOrDefault
             If Not IsNothing(cad) Then
                 ApiVars.Groups.Remove(cad)
             End If
@@ -218,7 +218,7 @@ Public Class ApiHelper
 
             Dim imgs = New List(Of BitmapSource)
             For Each mi In MapImages
-                Dim bmi = New BitmapImage(New Uri("http://api.synoria.com" & mi.Url))
+                Dim bmi = New BitmapImage(New Uri(Api.Endpoint.Address.Uri.GetLeftPart(UriPartial.Authority) & mi.Url))
 
                 mi.bitImg = bmi
                 AddHandler bmi.DownloadCompleted, AddressOf BitmapImage_DownloadCompleted

@@ -295,7 +295,7 @@ Module GlobalVars
 
 
         Dim VarNames() As String = {"AdminPass", "StartDestName", "DisplayMode", "ProjectKey", "WindowState", "BannerLogo", "BannerMessages", "HideMiddleFloors"}
-        Dim VarValues() As Object = {"", Nothing, "Landscape", "", "Test", "", BNames.ToArray, False}
+        Dim VarValues() As Object = {"", "", "Landscape", "", "Test", "", BNames.ToArray, False}
 
         Dim mustSave As Boolean = False
         For i = 0 To VarNames.Length - 1

@@ -750,6 +750,8 @@ Class PortraitWindow
         Dim kioskList As List(Of DestinationInfo) = ApiVars.Groups.SelectMany(Function(dg) dg.Dests).Where(Function(di) di.IsKiosk = "True").ToList
         If kioskList.Count = 0 Then
             Me.lbKiosks.ItemsSource = ApiVars.Groups.SelectMany(Function(dg) dg.Dests).ToList
+        Else
+            Me.lbKiosks.ItemsSource = kioskList
         End If
         ' The callback travels in Tag and is run in ChildWin_SelectKiosk_Closed.
         Me.ChildWin_SelectKiosk.Tag = CallBackFunc
