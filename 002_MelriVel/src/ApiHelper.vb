@@ -20,6 +20,8 @@ Public Class ApiHelper
     Public Shared PrevPathPoints As List(Of String) = Nothing
 
     Private Shared Sub _H2TWebService_GetGroupedDestinationsAndPoiCompleted(sender As Object, e As GetGroupedDestinationsAndPoiCompletedEventArgs) Handles Api.GetGroupedDestinationsAndPoiCompleted
+        ' Loading has ended, whether it worked or not.
+        GlobalVars.ActiveWindowInstance.HideBusy()
         If (IsNothing(e.Error)) Then
             GlobalVars.Destinations_Full.Clear()
             GlobalVars.Destinations.Clear()
