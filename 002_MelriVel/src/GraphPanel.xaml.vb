@@ -101,19 +101,19 @@ Public Class GraphPanel
     Public Sub ShowPath(points As String())
         Dim pts As List(Of Point) = points.Select(AddressOf ParsePoint).ToList
         If GlobalVars.HideMiddleFloors AndAlso GlobalVars.FloorYOffsets.Count > 0 Then
+            Dim pointFloors As List(Of FloorOffset) = pts.Select(Function(p) FloorAt(p.Y, GlobalVars.FloorYOffsets)).ToList
             Dim counter As New FloorCounter
-            For Each p As Point In pts
-                Dim fo As FloorOffset = FloorAt(p.Y, GlobalVars.FloorYOffsets)
+            For Each fo As FloorOffset In pointFloors
                 If fo IsNot Nothing Then counter(fo.FloorNumber) = 1
             Next
             If counter.FloorsToShow.Count > 0 Then
                 GlobalVars.tmpOffsets = GlobalVars.GetTmpOffsetsList(counter)
                 Dim moved As New List(Of Point)
-                For Each p As Point In pts
-                    Dim oldFo As FloorOffset = FloorAt(p.Y, GlobalVars.FloorYOffsets)
+                For i As Integer = 0 To pts.Count - 1
+                    Dim oldFo As FloorOffset = pointFloors(i)
                     If oldFo Is Nothing Then Continue For
                     Dim newFo As FloorOffset = GlobalVars.tmpOffsets.FirstOrDefault(Function(fo) fo.FloorNumber = oldFo.FloorNumber)
-                    If newFo IsNot Nothing Then moved.Add(New Point(p.X, p.Y + newFo.offset - oldFo.offset))
+                    If newFo IsNot Nothing Then moved.Add(New Point(pts(i).X, pts(i).Y + newFo.offset - oldFo.offset))
                 Next
                 pts = moved
                 ShowFloors()
