@@ -627,12 +627,12 @@ Class PortraitWindow
 #End Region
 
 #Region "Close Button"
-    Private Sub ClippingBorder2_PreviewMouseUp(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles ClippingBorder2.PreviewMouseUp
+    Private Sub TransitionBox_PreviewMouseUp(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles TransitionBox.PreviewMouseUp
         If TypeOf e.OriginalSource Is Image Then Return
 
         tmrClose.Stop()
 
-        ' Three taps on the banner area, each within 2 s of the one before, open the exit-password
+        ' Three taps on the rotating banner, each within 2 s of the one before, open the exit-password
         ' dialog. Each tap restarts the 2 s window, and taps on an image are ignored.
         CloseTapCount += 1
         If CloseTapCount < 3 Then
@@ -791,6 +791,8 @@ Class PortraitWindow
         dpOSK.Visibility = Windows.Visibility.Visible
         DirectionsPanel.Visibility = Windows.Visibility.Collapsed
 
+        ' With no selection left, a tap on the same destination asks for its route again.
+        ListView_Dests.UnselectAll()
         GlobalVars.DoEvents()
         GraphPanel1.HidePath(True)
     End Sub

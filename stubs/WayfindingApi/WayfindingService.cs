@@ -170,7 +170,7 @@ namespace WayfindingApi
     {
       var project = m_data.Find(key);
       if (project == null)
-        throw new ServiceFault("Server was unable to process request. ---> Failed to load project data for this project key.");
+        throw new ServiceFault("Server was unable to process request. ---> failed to load project data for this project key.");
       return project;
     }
   }
