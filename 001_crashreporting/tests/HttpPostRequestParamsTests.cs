@@ -70,5 +70,39 @@ namespace crashreporting.tests
         File.Delete(localFile);
       }
     }
+
+    [Fact]
+    public void RequestIsClosedWhenAFileCannotBeOpened()
+    {
+      var parameters = new HttpPostRequestParams();
+      parameters.AddString("project", "KEY-1");
+      parameters.AddFile("log", Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".missing"));
+
+      var url = "http://127.0.0.1:" + FreePort() + "/";
+      var listener = new HttpListener();
+      listener.Prefixes.Add(url);
+      listener.Start();
+      try
+      {
+        var received = Task.Run(() =>
+        {
+          var context = listener.GetContext();
+          using (var reader = new StreamReader(context.Request.InputStream, Encoding.UTF8))
+            return reader.ReadToEnd();
+        });
+
+        // Sent in chunks, the body reaches its end on the server only once the request stream is closed.
+        var request = (HttpWebRequest)WebRequest.Create(url);
+        request.SendChunked = true;
+        Assert.Throws<FileNotFoundException>(() => parameters.SetupRequest(request));
+
+        Assert.True(received.Wait(5000));
+        Assert.Contains("name=\"project\"\r\n\r\nKEY-1", received.Result);
+      }
+      finally
+      {
+        listener.Stop();
+      }
+    }
   }
 }

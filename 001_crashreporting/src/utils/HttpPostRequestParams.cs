@@ -101,55 +101,61 @@ namespace crashreporting.utils
       request.ContentType = "multipart/form-data; boundary=" + boundaryGuid;
       request.Method = "POST";
       var requestStream = request.GetRequestStream();
-
-      // All plain fields are written before any file part.
-      if (m_values.Count > 0)
+      // The request stream is closed even when a file cannot be opened or a write fails.
+      try
       {
-        foreach (var keyValuePair in m_values)
+        // All plain fields are written before any file part.
+        if (m_values.Count > 0)
         {
-          requestStream.Write(encodedGuidLine);
-          var text = String.Format(
-            "Content-Disposition: form-data; name=\"{0}\"\r\n\r\n{1}",
-            keyValuePair.Key, keyValuePair.Value);
-          var bytes = Encoding.UTF8.GetBytes(text);
-          requestStream.Write(bytes);
-        }
-      }
-
-      if (m_files.Count > 0)
-      {
-        var buffer = new byte[4096];
-        foreach (var keyValuePair in m_files)
-        {
-          requestStream.Write(encodedGuidLine);
-          var text = String.Format(
-            "Content-Disposition: form-data; name=\"{0}\"; filename=\"{1}\"\r\nContent-Type: {2}\r\n\r\n",
-            keyValuePair.Key, keyValuePair.Value.RemoteFileName, keyValuePair.Value.ContentMimeType);
-          requestStream.Write(Encoding.UTF8.GetBytes(text));
-
-          // The finally block still releases a stream that opened and then failed partway through
-          // the copy.
-          IO.Stream stream = null;
-          try
+          foreach (var keyValuePair in m_values)
           {
-            stream = keyValuePair.Value.OpenStreamFunc();
-            int bytesRead;
-            while ((bytesRead = stream.Read(buffer)) != 0)
+            requestStream.Write(encodedGuidLine);
+            var text = String.Format(
+              "Content-Disposition: form-data; name=\"{0}\"\r\n\r\n{1}",
+              keyValuePair.Key, keyValuePair.Value);
+            var bytes = Encoding.UTF8.GetBytes(text);
+            requestStream.Write(bytes);
+          }
+        }
+
+        if (m_files.Count > 0)
+        {
+          var buffer = new byte[4096];
+          foreach (var keyValuePair in m_files)
+          {
+            requestStream.Write(encodedGuidLine);
+            var text = String.Format(
+              "Content-Disposition: form-data; name=\"{0}\"; filename=\"{1}\"\r\nContent-Type: {2}\r\n\r\n",
+              keyValuePair.Key, keyValuePair.Value.RemoteFileName, keyValuePair.Value.ContentMimeType);
+            requestStream.Write(Encoding.UTF8.GetBytes(text));
+
+            // The finally block still releases a stream that opened and then failed partway through
+            // the copy.
+            IO.Stream stream = null;
+            try
             {
-              requestStream.Write(buffer, 0, bytesRead);
+              stream = keyValuePair.Value.OpenStreamFunc();
+              int bytesRead;
+              while ((bytesRead = stream.Read(buffer)) != 0)
+              {
+                requestStream.Write(buffer, 0, bytesRead);
+              }
+            }
+            finally
+            {
+              if (stream != null && keyValuePair.Value.CloseStreamFunc != null)
+                keyValuePair.Value.CloseStreamFunc(stream);
             }
           }
-          finally
-          {
-            if (stream != null && keyValuePair.Value.CloseStreamFunc != null)
-              keyValuePair.Value.CloseStreamFunc(stream);
-          }
         }
-      }
 
-      // The closing delimiter has a trailing "--", which tells the server no more parts follow.
-      requestStream.Write(Encoding.ASCII.GetBytes("\r\n--" + boundaryGuid + "--\r\n"));
-      requestStream.Close();
+        // The closing delimiter has a trailing "--", which tells the server no more parts follow.
+        requestStream.Write(Encoding.ASCII.GetBytes("\r\n--" + boundaryGuid + "--\r\n"));
+      }
+      finally
+      {
+        requestStream.Close();
+      }
     }
   }
 }
