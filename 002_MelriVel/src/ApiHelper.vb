@@ -23,6 +23,8 @@ Public Class ApiHelper
         ' Loading has ended, whether it worked or not.
         GlobalVars.ActiveWindowInstance.HideBusy()
         If (IsNothing(e.Error)) Then
+            ' A load that works lets the next failure be shown again.
+            LastApiErrorMessage = ""
             GlobalVars.Destinations_Full.Clear()
             GlobalVars.Destinations.Clear()
             ApiVars.Groups.Clear()
@@ -129,7 +131,8 @@ Public Class ApiHelper
 
             ' Any entry whose name contains StartingDestName, ignoring case, becomes the starting
             ' point and stays out of Destinations. If several match, the last one wins. The
-            ' coordinates are stored as "x,y", e.g. "120,45".
+            ' coordinates are stored as "x,y", e.g. "120,45". With no StartingDestName every entry
+            ' goes into Destinations.
             If Not String.IsNullOrEmpty(ApiVars.StartingDestName) Then
                 For i = 0 To tgList.Count - 1
                     If tgList(i).name.ToLower.Contains(ApiVars.StartingDestName.ToLower) Then
@@ -140,6 +143,9 @@ Public Class ApiHelper
                         GlobalVars.Destinations.Add(tgList(i))
                     End If
                 Next
+            Else
+                GlobalVars.Destinations_Full.AddRange(tgList)
+                tgList.ForEach(AddressOf GlobalVars.Destinations.Add)
             End If
 
             ' Group names are shown in list order: the "Groups" entries, then the "Other" entries,
@@ -160,8 +166,8 @@ Public Class ApiHelper
             If GlobalVars.IsKioskSettingSet = False Then GlobalVars.setKiosk()
         Else
             ' LastApiErrorMessage is shared with the map image handler. A message that contains
-            ' the last reported text is dropped, so a project that keeps failing shows one dialog
-            ' instead of one per call.
+            ' the last reported text is dropped until a load works, so a project that keeps failing
+            ' shows one dialog instead of one per call.
             If LastApiErrorMessage.Length > 0 AndAlso e.Error.Message.Contains(LastApiErrorMessage) Then
                 Exit Sub
             End If
@@ -330,8 +336,8 @@ Public Class ApiHelper
     End Sub
 
     ''' <summary>
-    ''' The start info is refreshed only once the completed count reaches the number of map images,
-    ''' so offsets are computed after every floor image has loaded.
+    ''' The start info is refreshed only once the completed count, failed images included, reaches
+    ''' the number of map images, so offsets are computed after every floor image has finished.
     ''' </summary>
     Private Shared Sub BitmapImage_DownloadCompleted(sender As Object, e As EventArgs)
         MapImageDownloadFinishedCount += 1
@@ -342,12 +348,14 @@ Public Class ApiHelper
     End Sub
     ''' <summary>
     ''' A failed image whose address holds the first host is pointed at the second host by replacing
-    ''' UriSource. Other failures are left alone.
+    ''' UriSource. Other failures count as finished downloads.
     ''' </summary>
     Private Shared Sub BitmapImage_DownloadFailed(sender As Object, e As ExceptionEventArgs)
         Dim c = DirectCast(sender, BitmapImage)
         If c.UriSource.ToString.Contains("synoria.net") Then
             c.UriSource = New Uri(c.UriSource.ToString.Replace("synoria.net", "talrotia.com"))
+        Else
+            BitmapImage_DownloadCompleted(sender, e)
         End If
 
     End Sub

@@ -82,7 +82,7 @@ Module GlobalVars
 
         Try
             Dim updatesXML As New XDocument
-            updatesXML = XDocument.Load("http://www.vendor.example/DesktopApps/KioskUpdates.php")
+            updatesXML = XDocument.Load("https://www.vendor.example/DesktopApps/KioskUpdates.php")
             Dim updateElements = updatesXML.Root.Elements(el_Update)
             Dim wUpdate As New Updates
             wUpdate.AppVersion = Version.Parse((updateElements.Elements(el_Update_Version).Value))
@@ -90,7 +90,8 @@ Module GlobalVars
             wUpdate.Updated = Date.Parse(updateElements.Elements(el_Update_DLink).Value)
             Dim CurrentAppVer As New Updates
 
-            If CurrentAppVer.AppVersion < wUpdate.AppVersion Then
+            ' Only an installer served over HTTPS is downloaded, so it cannot be swapped in transit.
+            If CurrentAppVer.AppVersion < wUpdate.AppVersion AndAlso New Uri(wUpdate.Url).Scheme = Uri.UriSchemeHttps Then
                 Application.Current.Dispatcher.BeginInvoke(New OneVarDelegate(AddressOf OpenDownloader), wUpdate.Url)
                 hasUpdated = True
             End If
@@ -413,7 +414,7 @@ Module GlobalVars
 
     Public Function IsBase64String(s As String) As Boolean
         s = s.Trim()
-        Return (s.Length Mod 4 = 0) AndAlso Regex.IsMatch(s, "^[a-zA-Z0-9\+/]*={0,3}$", RegexOptions.None)
+        Return (s.Length Mod 4 = 0) AndAlso Regex.IsMatch(s, "^[a-zA-Z0-9\+/]*={0,2}$", RegexOptions.None)
     End Function
 
 

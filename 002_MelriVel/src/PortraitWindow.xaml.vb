@@ -341,9 +341,10 @@ Class PortraitWindow
         End If
     End Sub
     Private Sub btnDown_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles btnDown.MouseLeave, btnUp.MouseLeave
-        ' The images are flipped back only if a press started here. Otherwise leaving would switch
-        ' them into the pressed look.
+        ' The images are flipped back only if a press started here, and only once. Otherwise leaving
+        ' would switch them into the pressed look.
         If Not isBtnDwnUpPressed Then Return
+        isBtnDwnUpPressed = False
         Dim g As Grid = DirectCast(sender, Grid)
         For Each img As Image In g.Children
             img.Visibility = IIf(img.Visibility = Windows.Visibility.Visible, Windows.Visibility.Collapsed, Windows.Visibility.Visible)
@@ -608,9 +609,9 @@ Class PortraitWindow
             End If
             Dim h As New HeaderControl(lineTxt)
             h.LogoImage = logoImage
-            ' Tag holds the index within BannerMessages, and the timer and TransitionEnded look
+            ' Tag holds the position within HeadersList, and the timer and TransitionEnded look
             ' headers up by it.
-            h.Tag = i
+            h.Tag = HeadersList.Count
             HeadersList.Add(h)
             InvisibleGrid.Children.Add(h)
         Next

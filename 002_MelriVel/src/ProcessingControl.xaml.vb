@@ -22,8 +22,8 @@ Public Class ProcessingControl
     Private _enabled As Boolean = True
     Public Property _Text As String
         Set(value As String)
-            ' The literal "crlf" becomes a line break, and empty text collapses the block.
-            value = value.Replace("crlf", vbCrLf)
+            ' The literal "crlf" becomes a line break, and empty or missing text collapses the block.
+            value = If(value, "").Replace("crlf", vbCrLf)
             txtBlock.Text = value
             If String.IsNullOrEmpty(value) Then
                 txtBlock.Visibility = Visibility.Collapsed

@@ -12,7 +12,7 @@ Partial Public Class UserControl1
     ''' </summary>
     Private Sub timer1_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles timer1.Elapsed
         ' Stopped first so a slow swap cannot queue overlapping ticks; loadImage starts it again
-        ' once the swap is done.
+        ' once the swap is done, while the control is loaded.
         timer1.Stop()
 
         Me.Dispatcher.Invoke(New SubsDelegate(AddressOf loadImage))
@@ -32,7 +32,8 @@ Partial Public Class UserControl1
             img3.Visibility = Windows.Visibility.Hidden
             img1.Visibility = Windows.Visibility.Visible
         End If
-        timer1.Start()
+        ' A control that has been unloaded meanwhile stays stopped until it is loaded again.
+        If IsLoaded Then timer1.Start()
     End Sub
     Public Sub New()
 
@@ -46,6 +47,9 @@ Partial Public Class UserControl1
     End Sub
     Private Sub UserControl1_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         timer1.Start()
+    End Sub
+    Private Sub UserControl1_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        timer1.Stop()
     End Sub
 
  

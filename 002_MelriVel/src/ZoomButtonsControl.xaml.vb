@@ -87,6 +87,8 @@ Partial Public Class ZoomButtonsControl
 
         ' Stopped so the hide runs once per show; the next tap or zoom action starts it again.
         autoHideTimer.Stop()
+        ' The fading group takes no more taps.
+        Me.ZoomButtons.IsHitTestVisible = False
 
         Dim animationA As New Storyboard
         Dim animationB As New Storyboard
@@ -99,7 +101,7 @@ Partial Public Class ZoomButtonsControl
 
         ' Fade in single blue button.
         Dim blueButtonFadeIn As New DoubleAnimation With {.From = 0, .To = 1, .Duration = TimeSpan.FromSeconds(1)}
-        ' The zoom buttons stay hit-testable until the blue button's 1 s fade-in ends.
+        ' The blue button takes taps again once its 1 s fade-in ends.
         AddHandler blueButtonFadeIn.Completed, AddressOf ShowSingleBtn_Completed
         Storyboard.SetTargetName(blueButtonFadeIn, "btnShowZoomBtns")
         Storyboard.SetTargetProperty(blueButtonFadeIn, New PropertyPath(UIElement.OpacityProperty))
