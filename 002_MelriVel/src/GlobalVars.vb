@@ -69,7 +69,7 @@ Module GlobalVars
         _HasShownTheLaunchInfoBox = True
 
         Dim k As String = "To access the menu and/or close this application, triple click on the rotating banner at the top of the window. This will open the menu which will require you to enter the admin password to continue. The admin password is blank by default."
-        Xceed.Wpf.Toolkit.MessageBox.Show(k, "SynoRia™ -- Getting Started", Xceed.Wpf.Toolkit.MessageBoxButtonEx.OK)
+        Xceed.Wpf.Toolkit.MessageBox.Show(k, "SynoRia™ -- Getting Started", MessageBoxButton.OK)
     End Sub
 
     Function CheckForUpdates() As Boolean
@@ -353,7 +353,7 @@ Module GlobalVars
             SendInitialUsageReport()
             Dim ProjectName As String = ApiHelper.Api.GetProjectNameFromUniqueID(ProjectUniqueId)
             If String.IsNullOrEmpty(ProjectName) Then
-                Xceed.Wpf.Toolkit.MessageBox.Show("Invalid Project Key Loaded From Settings.", "Validate Project Key Failed", Xceed.Wpf.Toolkit.MessageBoxButtonEx.OK, MessageBoxImage.Error)
+                Xceed.Wpf.Toolkit.MessageBox.Show("Invalid Project Key Loaded From Settings.", "Validate Project Key Failed", MessageBoxButton.OK, MessageBoxImage.Error)
                 Return False
             Else
                 CrashReporting.CrashReporter.SetProjectKey(ProjectUniqueId)
@@ -375,7 +375,7 @@ Module GlobalVars
         Dim XmlNS As XNamespace = XNamespace.Get("")
         Dim el_StartDest As XName = XmlNS.GetName("StartDestName")
         If IsNothing(di) Then
-            Xceed.Wpf.Toolkit.MessageBox.Show("The Kiosk Location Name is not set." & vbNewLine + vbNewLine + "This application will now close", "Application Error", Xceed.Wpf.Toolkit.MessageBoxButtonEx.OK, MessageBoxImage.Error)
+            Xceed.Wpf.Toolkit.MessageBox.Show("The Kiosk Location Name is not set." & vbNewLine + vbNewLine + "This application will now close", "Application Error", MessageBoxButton.OK, MessageBoxImage.Error)
             ' exit application use message box to stop further action
             ActiveWindowInstance.Close()
             Exit Sub

@@ -7,18 +7,13 @@ using System.Windows.Markup;
 
 namespace Xceed.Wpf.Toolkit
 {
-  public enum MessageBoxButtonEx
-  {
-    OK = MessageBoxButton.OK,
-  }
-
   public static class MessageBox
   {
     public static MessageBoxResult Show(string messageText, string caption,
-                                        MessageBoxButtonEx button = MessageBoxButtonEx.OK,
+                                        MessageBoxButton button = MessageBoxButton.OK,
                                         MessageBoxImage icon = MessageBoxImage.None)
     {
-      return System.Windows.MessageBox.Show(messageText, caption, (MessageBoxButton)button, icon);
+      return System.Windows.MessageBox.Show(messageText, caption, button, icon);
     }
   }
 }
