@@ -19,7 +19,7 @@ Public Class ApiHelper
     Shared LastApiErrorMessage As String = ""
     Public Shared PrevPathPoints As List(Of String) = Nothing
 
-    Private Shared Sub _H2TWebService_GetGroupedDestinationsAndPoiCompleted(sender As Object, e As GetGroupedDestinationsAndPoiCompletedEventArgs) Handles Api.GetGroupedDestinationsAndPoiCompleted
+    Private Shared Sub Api_GetGroupedDestinationsAndPoiCompleted(sender As Object, e As GetGroupedDestinationsAndPoiCompletedEventArgs) Handles Api.GetGroupedDestinationsAndPoiCompleted
         ' Loading has ended, whether it worked or not.
         GlobalVars.ActiveWindowInstance.HideBusy()
         If (IsNothing(e.Error)) Then
@@ -123,10 +123,10 @@ Public Class ApiHelper
                                                                       End Function).ToList
             ApiVars.Groups.Add(New DestinationGroup("All Destinations", tgList))
 
-            Dim cad = (From dg In ApiVars.Groups
-                       Where dg.Name = "NoGroupOrDepartment").FirstOrDefault
-            If Not IsNothing(cad) Then
-                ApiVars.Groups.Remove(cad)
+            Dim noGroup = (From dg In ApiVars.Groups
+                           Where dg.Name = "NoGroupOrDepartment").FirstOrDefault
+            If Not IsNothing(noGroup) Then
+                ApiVars.Groups.Remove(noGroup)
             End If
 
             ' Any entry whose name contains StartingDestName, ignoring case, becomes the starting
@@ -182,20 +182,20 @@ Public Class ApiHelper
                 ' This strips the SOAP wrapper text and cuts the message before the server stack
                 ' trace. The -1 also drops the character just before the marker. A marker at
                 ' position 0, or no marker, leaves the text whole.
-                Dim ea As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
-                If ea.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then ea = ea.Substring(0, ea.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
-                LastApiErrorMessage = ea
+                Dim errorText As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
+                If errorText.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then errorText = errorText.Substring(0, errorText.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
+                LastApiErrorMessage = errorText
 
                 MessageBox.Show("ERROR.  This project is not active." & New String(vbCr, 2) &
                                 "Please log into your account at http://www.synoria.com for further details.",
                                 "Get Destinations Error", , System.Windows.MessageBoxImage.Error)
                 GlobalVars.ActiveWindowInstance.ForceChangeProject()
             Else
-                Dim ea As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
-                If ea.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then ea = ea.Substring(0, ea.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
-                LastApiErrorMessage = ea
+                Dim errorText As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
+                If errorText.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then errorText = errorText.Substring(0, errorText.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
+                LastApiErrorMessage = errorText
 
-                MessageBox.Show(ea,
+                MessageBox.Show(errorText,
                                 "Get Destinations Error", , System.Windows.MessageBoxImage.Error)
             End If
 
@@ -242,20 +242,20 @@ Public Class ApiHelper
             End If
 
             If e.Error.Message.Contains("project is not active") Then
-                Dim ea As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
-                If ea.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then ea = ea.Substring(0, ea.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
-                LastApiErrorMessage = ea
+                Dim errorText As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
+                If errorText.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then errorText = errorText.Substring(0, errorText.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
+                LastApiErrorMessage = errorText
 
                 MessageBox.Show("ERROR.  This project is not active." & New String(vbCr, 2) &
                                 "Please log into your account at http://www.synoria.com for further details.",
                                 "Get Map Images Error", , System.Windows.MessageBoxImage.Error)
                 GlobalVars.ActiveWindowInstance.ForceChangeProject()
             Else
-                Dim ea As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
-                If ea.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then ea = ea.Substring(0, ea.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
-                LastApiErrorMessage = ea
+                Dim errorText As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
+                If errorText.IndexOf("at MidetorAPI.WebsiteApi") > 0 Then errorText = errorText.Substring(0, errorText.IndexOf("at MidetorAPI.WebsiteApi") - 1).Trim
+                LastApiErrorMessage = errorText
 
-                MessageBox.Show(ea,
+                MessageBox.Show(errorText,
                                 "Get Map Images Error", , System.Windows.MessageBoxImage.Error)
             End If
 
@@ -267,7 +267,7 @@ Public Class ApiHelper
             GlobalVars.ActiveWindowInstance.DirectionsLoaded()
 
             Dim pts = New List(Of String)
-            Dim cads = New List(Of String)
+            Dim directionLines = New List(Of String)
             With e.Result
                 For i = 0 To .Length - 1
                     ' The result mixes String(), Directions and FloorPathInfo items and is
@@ -279,26 +279,25 @@ Public Class ApiHelper
                         If Not .GetValue(i).Text.StartsWith("Arrive at floor") AndAlso
                             Not .GetValue(i).Text.StartsWith("Departing floor") Then
 
-                            Dim cas As String() = .GetValue(i).Text.Split(";")
-                            For y = 0 To cas.Length - 1
-                                ' Numbering follows cads.Count, so it continues across Directions
-                                ' items. Numbers 1–9 get three spaces and 10 or more get two, so
-                                ' the text lines up, e.g. "9)   Turn left" and "10)  Exit".
-                                Dim num = cads.Count + 1
-                                Dim ca = num.ToString
-                                If ca.Length = 1 Then
-                                    ca = ca & ")   "
+                            Dim steps As String() = .GetValue(i).Text.Split(";")
+                            For y = 0 To steps.Length - 1
+                                ' Numbering follows directionLines.Count, so it continues across
+                                ' Directions items. Numbers 1–9 get three spaces and 10 or more get
+                                ' two, so the text lines up, e.g. "9)   Turn left" and "10)  Exit".
+                                Dim stepLabel = (directionLines.Count + 1).ToString
+                                If stepLabel.Length = 1 Then
+                                    stepLabel = stepLabel & ")   "
                                 Else
-                                    ca = ca & ")  "
+                                    stepLabel = stepLabel & ")  "
                                 End If
 
-                                cads.Add(ca & cas(y))
+                                directionLines.Add(stepLabel & steps(y))
                             Next
                         End If
                     ElseIf TypeOf (.GetValue(i)) Is FloorPathInfo Then
-                        Dim pss As String() = .GetValue(i).PathNodes
-                        For p = 0 To pss.Length - 1
-                            pts.Add(pss(p))
+                        Dim pathNodes As String() = .GetValue(i).PathNodes
+                        For p = 0 To pathNodes.Length - 1
+                            pts.Add(pathNodes(p))
                         Next
                     End If
                 Next
@@ -307,7 +306,7 @@ Public Class ApiHelper
             ' This holds the nodes of all floors joined in result order.
             PrevPathPoints = pts
 
-            ActiveWindowInstance.ListBox_Directions.ItemsSource = cads
+            ActiveWindowInstance.ListBox_Directions.ItemsSource = directionLines
             ' Only the portrait layout opens DirectionsPanel here.
             If TypeOf (GlobalVars.ActiveWindowInstance) Is PortraitWindow Then
                 ActiveWindowInstance.DirectionsPanel.Visibility = Visibility.Visible
@@ -321,9 +320,9 @@ Public Class ApiHelper
             If e.Error.Message.ToLower.Contains("path not found") Then
                 MsgBox("Path Not Found!")
             Else
-                Dim ea As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
-                If ea.IndexOf("at MidetorAPI.WebsiteApi.GetPath(") > 0 Then ea = ea.Substring(0, ea.IndexOf("at MidetorAPI.WebsiteApi.GetPath(") - 1).Trim
-                MessageBox.Show(ea,
+                Dim errorText As String = e.Error.Message.Replace("System.Web.Services.Protocols.SoapException: Server was unable to process request. ---> System.Exception: ", "")
+                If errorText.IndexOf("at MidetorAPI.WebsiteApi.GetPath(") > 0 Then errorText = errorText.Substring(0, errorText.IndexOf("at MidetorAPI.WebsiteApi.GetPath(") - 1).Trim
+                MessageBox.Show(errorText,
                 "GetPath Error", , System.Windows.MessageBoxImage.Error)
             End If
 
@@ -351,9 +350,9 @@ Public Class ApiHelper
     ''' UriSource. Other failures count as finished downloads.
     ''' </summary>
     Private Shared Sub BitmapImage_DownloadFailed(sender As Object, e As ExceptionEventArgs)
-        Dim c = DirectCast(sender, BitmapImage)
-        If c.UriSource.ToString.Contains("synoria.net") Then
-            c.UriSource = New Uri(c.UriSource.ToString.Replace("synoria.net", "talrotia.com"))
+        Dim bitmap = DirectCast(sender, BitmapImage)
+        If bitmap.UriSource.ToString.Contains("synoria.net") Then
+            bitmap.UriSource = New Uri(bitmap.UriSource.ToString.Replace("synoria.net", "talrotia.com"))
         Else
             BitmapImage_DownloadCompleted(sender, e)
         End If
