@@ -25,23 +25,23 @@ Module GlobalVars
     Public appDataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & ("\SynoRia_KioskApp")
     Public AppDirectory As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
-    Public WithEvents tmrConnMon As New Timers.Timer With {.Interval = (1000 * 60) * 60, .AutoReset = True, .Enabled = True}
+    Public WithEvents tmrUsageReport As New Timers.Timer With {.Interval = (1000 * 60) * 60, .AutoReset = True, .Enabled = True}
     Public BannerMessages As New ObservableCollection(Of BannerMessage)
     Public ProjectOwnerStatus As New UserStatus
 
-    Private Sub tmrConnMon_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles tmrConnMon.Elapsed
+    Private Sub tmrUsageReport_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles tmrUsageReport.Elapsed
         SendUsageReport()
     End Sub
 
     Public Sub SendUsageReport()
         Try
             Dim wc As New WebClient
-            'Get all neccessary data to form the soup url string
+            'Get all necessary data to form the query string
             Dim osVersion As String = OSInfo.VersionString
             Dim token As String = "YOUR_USAGE_REPORT_TOKEN"
             Dim appversion As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString()
-            Dim SoupURLString As String = String.Format("?token={0}&appversion={1}&osinfo={2}&projectkey={3}", token, appversion, osVersion, ApiVars.ProjectUniqueId)
-            wc.DownloadString("http://vendor.example/appmonitor/report.php" & SoupURLString)
+            Dim queryString As String = String.Format("?token={0}&appversion={1}&osinfo={2}&projectkey={3}", token, appversion, osVersion, ApiVars.ProjectUniqueId)
+            wc.DownloadString("http://vendor.example/appmonitor/report.php" & queryString)
         Catch ex As Exception
             ' silently
         End Try
@@ -68,8 +68,8 @@ Module GlobalVars
         End If
         _HasShownTheLaunchInfoBox = True
 
-        Dim k As String = "To access the menu and/or close this application, triple click on the rotating banner at the top of the window. This will open the menu which will require you to enter the admin password to continue. The admin password is blank by default."
-        Xceed.Wpf.Toolkit.MessageBox.Show(k, "SynoRia™ -- Getting Started", MessageBoxButton.OK)
+        Dim message As String = "To access the menu and/or close this application, triple click on the rotating banner at the top of the window. This will open the menu which will require you to enter the admin password to continue. The admin password is blank by default."
+        Xceed.Wpf.Toolkit.MessageBox.Show(message, "SynoRia™ -- Getting Started", MessageBoxButton.OK)
     End Sub
 
     Function CheckForUpdates() As Boolean
@@ -78,16 +78,16 @@ Module GlobalVars
         Dim el_Update As XName = XmlNS.GetName("update")
         Dim el_Update_Version As XName = XmlNS.GetName("version")
         Dim el_Update_URL As XName = XmlNS.GetName("url")
-        Dim el_Update_DLink As XName = XmlNS.GetName("date")
+        Dim el_Update_Date As XName = XmlNS.GetName("date")
 
         Try
             Dim updatesXML As New XDocument
             updatesXML = XDocument.Load("https://www.vendor.example/DesktopApps/KioskUpdates.php")
             Dim updateElements = updatesXML.Root.Elements(el_Update)
             Dim wUpdate As New Updates
-            wUpdate.AppVersion = Version.Parse((updateElements.Elements(el_Update_Version).Value))
+            wUpdate.AppVersion = Version.Parse(updateElements.Elements(el_Update_Version).Value)
             wUpdate.Url = updateElements.Elements(el_Update_URL).Value
-            wUpdate.Updated = Date.Parse(updateElements.Elements(el_Update_DLink).Value)
+            wUpdate.Updated = Date.Parse(updateElements.Elements(el_Update_Date).Value)
             Dim CurrentAppVer As New Updates
 
             ' Only an installer served over HTTPS is downloaded, so it cannot be swapped in transit.
@@ -115,13 +115,13 @@ Module GlobalVars
         End If
         IsDoingEvents = True
         Try
-            Dim lamb As New Action(Function() As Object
+            Dim endDoEvents As New Action(Function() As Object
                                        IsDoingEvents = False
                                        Return Nothing
                                    End Function)
 
 
-            Application.Current.Dispatcher.Invoke(lamb, DispatcherPriority.Background, Nothing)
+            Application.Current.Dispatcher.Invoke(endDoEvents, DispatcherPriority.Background, Nothing)
         Catch ex As Exception
         End Try
 
@@ -257,16 +257,16 @@ Module GlobalVars
     Public Sub GetRemoteBannerMessages()
         Try
             Dim WC As New WebClient
-            Dim ProjectNames As String = WC.DownloadString("http://portal.vendor.example/appadverts/bannermessages.php")
-            If ProjectNames.Length > 0 Then
-                Dim projectNamesXML As New XDocument
-                projectNamesXML = XDocument.Parse(ProjectNames)
+            Dim bannerText As String = WC.DownloadString("http://portal.vendor.example/appadverts/bannermessages.php")
+            If bannerText.Length > 0 Then
+                Dim bannerXML As New XDocument
+                bannerXML = XDocument.Parse(bannerText)
                 Dim XmlNS As XNamespace = XNamespace.Get("")
                 Dim el_BannerMessages As XName = XmlNS.GetName("BannerMessages")
 
-                If Not IsNothing(projectNamesXML) AndAlso projectNamesXML.Root.Elements(el_BannerMessages).Descendants("BannerMessage").Count > 0 Then
+                If Not IsNothing(bannerXML) AndAlso bannerXML.Root.Elements(el_BannerMessages).Descendants("BannerMessage").Count > 0 Then
                     BannerMessages.Clear()
-                    For Each bm As XElement In projectNamesXML.Root.Elements(el_BannerMessages).Descendants("BannerMessage")
+                    For Each bm As XElement In bannerXML.Root.Elements(el_BannerMessages).Descendants("BannerMessage")
                         BannerMessages.Add(bm.Value)
                     Next
                 End If
