@@ -103,7 +103,7 @@ Class PortraitWindow
 
     Private isBtnDwnUpPressed As Boolean = False
 
-    Private idx As Integer = 1
+    Private headerIdx As Integer = 1
 
     Private HasHeaderRotated As Boolean = False
     Private hasLastTransitionEnded As Boolean = True
@@ -460,9 +460,8 @@ Class PortraitWindow
             ' A route is requested only once a starting kiosk is known. Otherwise only the end
             ' point is marked.
             If Not IsNothing(ApiVars.StartingDest) Then
-                Dim DestNameToPass As String = ApiVars.StartingDestCoords
                 ApiHelper.Api.GetPathAsync(ApiHelper.AuthHeader, ApiVars.ProjectUniqueId,
-                                           0, ApiVars.StartingDest.FloorNumber, DestNameToPass, ApiVars.EndingDest.FloorNumber, endCoord, True)
+                                           0, ApiVars.StartingDest.FloorNumber, ApiVars.StartingDestCoords, ApiVars.EndingDest.FloorNumber, endCoord, True)
                 ShowBusy("ProcessingcrlfPlease Wait")
             Else
                 GraphPanel1.showEndInfo(endCoord)
@@ -515,9 +514,9 @@ Class PortraitWindow
     Private Sub TransitionBox_TransitionEnded(sender As Object, e As Transitionals.Controls.TransitionEventArgs) Handles TransitionBox.TransitionEnded
         ' Nothing is returned to InvisibleGrid until the timer has rotated at least once.
         If Not HasHeaderRotated Then Return
-        ' The header being replaced is the one before idx, wrapping from 0 to the last entry. It
-        ' goes back into InvisibleGrid unless it is already there.
-        Dim targIdx As Integer = idx - 1
+        ' The header being replaced is the one before headerIdx, wrapping from 0 to the last entry.
+        ' It goes back into InvisibleGrid unless it is already there.
+        Dim targIdx As Integer = headerIdx - 1
         If targIdx < 0 Then
             targIdx = HeadersList.Count - 1
         End If
@@ -544,12 +543,12 @@ Class PortraitWindow
             hasLastTransitionEnded = False
 
             HasHeaderRotated = True
-            idx += 1
-            If idx > HeadersList.Count - 1 Then
-                idx = 0
+            headerIdx += 1
+            If headerIdx > HeadersList.Count - 1 Then
+                headerIdx = 0
             End If
 
-            Dim targHead As HeaderControl = HeadersList.Where(Function(hc) hc.Tag = idx).First
+            Dim targHead As HeaderControl = HeadersList.Where(Function(hc) hc.Tag = headerIdx).First
             ' A control can have only one parent, so the header leaves InvisibleGrid before it
             ' becomes the TransitionBox content.
             InvisibleGrid.Children.Remove(targHead)
@@ -594,8 +593,8 @@ Class PortraitWindow
         ' When no message has text, two defaults are used.
         If GlobalVars.BannerMessages.Where(Function(bm) Not String.IsNullOrEmpty(bm.Message)).Count = 0 Then
             GlobalVars.BannerMessages.Clear()
-            GlobalVars.BannerMessages.Add(CType("SynoRia™", BannerMessage))
-            GlobalVars.BannerMessages.Add(CType("Project Name", BannerMessage))
+            GlobalVars.BannerMessages.Add("SynoRia™")
+            GlobalVars.BannerMessages.Add("Project Name")
         End If
 
         For i As Integer = 0 To GlobalVars.BannerMessages.Count - 1
@@ -616,12 +615,12 @@ Class PortraitWindow
             InvisibleGrid.Children.Add(h)
         Next
 
-        idx = 0
+        headerIdx = 0
 
         TransitionBox.TransitionsEnabled = True
-        Dim bc As HeaderControl = InvisibleGrid.Children.OfType(Of HeaderControl)().Where(Function(hc) hc.Tag = idx).First
-        InvisibleGrid.Children.Remove(bc)
-        TransitionBox.Content = bc
+        Dim firstHeader As HeaderControl = InvisibleGrid.Children.OfType(Of HeaderControl)().Where(Function(hc) hc.Tag = headerIdx).First
+        InvisibleGrid.Children.Remove(firstHeader)
+        TransitionBox.Content = firstHeader
 
         StartBannerTimer()
     End Sub
@@ -736,7 +735,7 @@ Class PortraitWindow
             Dim clickedDest As DestinationInfo = DirectCast(item.Content, DestinationInfo)
             ApiVars.StartingDestName = clickedDest.name
             ApiVars.StartingDest = clickedDest
-            ApiVars.StartingDestCoords = CStr(clickedDest.x & "," & clickedDest.y)
+            ApiVars.StartingDestCoords = clickedDest.x & "," & clickedDest.y
             Me.ChildWin_SelectKiosk.DialogResult = True
         End If
     End Sub
