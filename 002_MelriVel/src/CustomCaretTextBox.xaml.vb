@@ -143,7 +143,7 @@ Partial Public Class CustomCaretTextBox
         ' The brush has no effect on the measured width.
         Dim ftc As FormattedText = New FormattedText("0",
                                                      System.Globalization.CultureInfo.CurrentCulture,
-                                                     CType(IIf(System.Globalization.CultureInfo.CurrentCulture.TextInfo.IsRightToLeft, FlowDirection.RightToLeft, FlowDirection.LeftToRight), FlowDirection),
+                                                     If(System.Globalization.CultureInfo.CurrentCulture.TextInfo.IsRightToLeft, FlowDirection.RightToLeft, FlowDirection.LeftToRight),
                                                      New Typeface(Me.FontFamily.ToString()),
                                                      Me.TextBox_FontSize,
                                                      New SolidColorBrush(Colors.White))

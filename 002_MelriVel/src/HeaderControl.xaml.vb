@@ -12,22 +12,22 @@ Public Class HeaderControl
 
 #Region "Dependency Properties"
     Public Shared BannerTextProperty As DependencyProperty = DependencyProperty.Register("BannerText", GetType(String),
-                                                                                            GetType(HeaderControl), New UIPropertyMetadata(CObj("SynoRia™")))
+                                                                                            GetType(HeaderControl), New UIPropertyMetadata("SynoRia™"))
     ''' <summary>
     ''' The default bitmap is created once and shared by every instance that leaves LogoImage unset.
     ''' </summary>
     Public Shared LogoImageProperty As DependencyProperty = DependencyProperty.Register("LogoImage", GetType(BitmapImage),
-                                                                                            GetType(HeaderControl), New UIPropertyMetadata(CObj(New BitmapImage(New Uri("pack://application:,,,/MelriVel;component/Images/wfp_logo.png")))))
+                                                                                            GetType(HeaderControl), New UIPropertyMetadata(New BitmapImage(New Uri("pack://application:,,,/MelriVel;component/Images/wfp_logo.png"))))
     ''' <summary>
     ''' These defaults are captured once when the type is initialized and then go stale; each
     ''' constructor overwrites them with the current time and date.
     ''' </summary>
     Public Shared TimeTextProperty As DependencyProperty = DependencyProperty.Register("TimeText", GetType(String),
-                                                                                            GetType(HeaderControl), New UIPropertyMetadata(CObj(Now.ToString("h:mm tt"))))
+                                                                                            GetType(HeaderControl), New UIPropertyMetadata(Now.ToString("h:mm tt")))
     Public Shared DateTextProperty As DependencyProperty = DependencyProperty.Register("DateText", GetType(String),
-                                                                                            GetType(HeaderControl), New UIPropertyMetadata(CObj(Now.ToString("MMMM d, yyyy"))))
+                                                                                            GetType(HeaderControl), New UIPropertyMetadata(Now.ToString("MMMM d, yyyy")))
     Public Shared Label_ForegroundProperty As DependencyProperty = DependencyProperty.Register("Label_Foreground", GetType(Brush),
-                                                                                            GetType(HeaderControl), New UIPropertyMetadata(CObj(Brushes.White)))
+                                                                                            GetType(HeaderControl), New UIPropertyMetadata(Brushes.White))
 
     <Category("Common")>
     Public Property BannerText() As String

@@ -8,7 +8,7 @@ Public Class MapBalloon
     ''' Defaults to an empty string, so a balloon shows no label until Text is set.
     ''' </summary>
     Public Shared TextProperty As DependencyProperty = DependencyProperty.Register("Text", GetType(String),
-                                                                                            GetType(MapBalloon), New UIPropertyMetadata(CObj(String.Empty)))
+                                                                                            GetType(MapBalloon), New UIPropertyMetadata(String.Empty))
 
     <Category("Common")>
     Public Property Text() As String

@@ -27,7 +27,7 @@ Public NotInheritable Class VisualTreeHelperExtensions
             End If
         Loop While target IsNot Nothing AndAlso Not TypeOf target Is T
         ' Returns Nothing when the root is reached with no match.
-        Return If(TryCast(target, T) IsNot Nothing, TryCast(target, T), Nothing)
+        Return TryCast(target, T)
     End Function
 
     ''' <summary>
