@@ -24,7 +24,6 @@ Public Class BannerMessage
 
         ' A Nothing Message counts as empty text, but a Nothing operand throws when its Message is
         ' read.
-        Dim str As String = s1.Message + s2.Message
-        Return New BannerMessage(str)
+        Return New BannerMessage(s1.Message + s2.Message)
     End Operator
 End Class

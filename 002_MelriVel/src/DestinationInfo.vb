@@ -123,8 +123,7 @@ Public Class DestinationInfo
             If String.IsNullOrEmpty(input) Then Return input
             If GlobalVars.IsBase64String(input) = False Then Return input
             Dim bytInput As Byte() = Convert.FromBase64String(input) 'correct buffer from which to strip the padding
-            Dim sResult As String = System.Text.UTF8Encoding.UTF8.GetString(bytInput) 'reads the decoded bytes as utf8.  This drops the padding.
-            Return sResult
+            Return System.Text.UTF8Encoding.UTF8.GetString(bytInput) 'reads the decoded bytes as utf8.  This drops the padding.
         Catch ex As Exception
             Return input
         End Try

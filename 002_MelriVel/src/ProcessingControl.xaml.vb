@@ -93,8 +93,7 @@ Public Class ProcessingControl
         imgNum += 1
         ' After frame 11 the index wraps to 0.
         If imgNum > imgList.Count - 1 Then imgNum = 0
-        Dim d As New SubsDelegate(AddressOf loadImage)
-        Me.Dispatcher.Invoke(d)
+        Me.Dispatcher.Invoke(New SubsDelegate(AddressOf loadImage))
     End Sub
     Private Sub loadImage()
         Image1.Source = imgList(imgNum)

@@ -145,13 +145,8 @@ Partial Public Class ZoomButtonsControl
         Me.btnShowZoomBtns.IsHitTestVisible = True
     End Sub
     Private Sub ZoomButtons_IsVisibleChanged(sender As Object, e As System.Windows.DependencyPropertyChangedEventArgs) Handles ZoomButtons.IsVisibleChanged
-        Dim s As String = ""
     End Sub
     Private Sub DoubleAnimation_Completed(sender As Object, e As System.EventArgs)
-        Dim s As String
-
-        s = ""
-
     End Sub
 #End Region
 

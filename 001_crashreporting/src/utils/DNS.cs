@@ -69,8 +69,7 @@ namespace crashreporting.utils
     [CanBeNull]
     public static IPAddress Lookup(string host, int timeout = DEFAULT_TIMEOUT)
     {
-      var r = new DnsRequest(host);
-      return r.Lookup(timeout);
+      return new DnsRequest(host).Lookup(timeout);
     }
   }
 }
