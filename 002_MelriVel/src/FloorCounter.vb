@@ -36,11 +36,11 @@ Public Class FloorCounter
 
             Dim SkipFloorList As New List(Of Integer)
 
-            For Each Flr1 In Floors
+            For Each floorCount In Floors
                 ' Floors counted below 2 are skipped and FloorsToShow takes the rest, so each
                 ' stored floor lands in exactly one list.
-                If Flr1.Value < 2 Then
-                    SkipFloorList.Add(Flr1.Key)
+                If floorCount.Value < 2 Then
+                    SkipFloorList.Add(floorCount.Key)
                 End If
             Next
             Return SkipFloorList
@@ -51,9 +51,9 @@ Public Class FloorCounter
         Get
             Dim ShowFloorList As New List(Of Integer)
 
-            For Each Flr1 In Floors
-                If Flr1.Value > 1 Then
-                    ShowFloorList.Add(Flr1.Key)
+            For Each floorCount In Floors
+                If floorCount.Value > 1 Then
+                    ShowFloorList.Add(floorCount.Key)
                 End If
             Next
             Return ShowFloorList
