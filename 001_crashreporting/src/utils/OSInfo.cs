@@ -71,12 +71,10 @@ namespace crashreporting.utils
       if (Environment.OSVersion.Platform != PlatformID.Win32NT)
         return OSType.Other;
 
-      var majorVersion = Environment.OSVersion.Version.Major;
-      switch (majorVersion)
+      switch (Environment.OSVersion.Version.Major)
       {
         case 5:
-          var minorVersion = Environment.OSVersion.Version.Minor;
-          switch (minorVersion)
+          switch (Environment.OSVersion.Version.Minor)
           {
             // Version 5.1 is reported as XP whatever the product type.
             case 1:
